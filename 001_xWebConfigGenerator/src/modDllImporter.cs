@@ -1,0 +1,24 @@
+using System;
+using System.Runtime.InteropServices;
+using Microsoft.VisualBasic;
+
+namespace xWebConfigGenerator
+{
+	internal static class modDllImporter
+	{
+		private const string _xwcgDllFilename = "C:\\xwcg\\xwcg.dll";
+		private const string _xwcgCreateBufferFuncName = "xwcgCreateBuffer";
+		private const string _xwcgEncryptStringFuncName = "xwcgEncryptString";
+		private const string _xwcgDecryptStringFuncName = "xwcgDecryptString";
+
+		[DllImport("C:\\xwcg\\xwcg.dll", EntryPoint = "xwcgCreateBuffer", SetLastError = true, CallingConvention = CallingConvention.StdCall)]
+		public static extern int xwcgCreateBuffer(string inTemplateFile, string inParamsStr, uint inBufSize, IntPtr outBuf);
+
+		[DllImport("C:\\xwcg\\xwcg.dll", EntryPoint = "xwcgEncryptString", SetLastError = true, CallingConvention = CallingConvention.StdCall)]
+		public static extern bool xwcgEncryptString(string inPlainStr, string inSaltStr, ref string outEncryptedStr);
+
+		[DllImport("C:\\xwcg\\xwcg.dll", EntryPoint = "xwcgDecryptString", SetLastError = true, CallingConvention = CallingConvention.StdCall)]
+		public static extern bool xwcgDecryptString(string inEncryptedStr, string inSaltStr, ref string outDecryptedStr);
+	}
+
+}
