@@ -1,0 +1,4 @@
+CREATE TABLE IF NOT EXISTS shop_ninja_config (
+  GUID VARCHAR(64) NOT NULL PRIMARY KEY,
+  NinjaConfigAPR BLOB
+);
