@@ -1,0 +1,54 @@
+' Needs an X display (the README's test command runs under xvfb-run): Mono's Windows Forms can't create a form without one.
+Public Class Base64Tests
+
+    ' The form as Sub Main creates it, shown so that Base64_Load fills the encoding list.
+    Private Shared Function ShowForm() As Form
+        Dim form As New Global.Base64.Base64
+        form.Show()
+        Return form
+    End Function
+
+    Private Shared Sub Press(ByVal form As Form, ByVal button As String)
+        CType(form.Controls(button), Button).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ToBase64UsesTheChosenEncoding()
+        Using form As Form = ShowForm()
+            form.Controls("tBox_Clear").Text = "A"
+            Press(form, "btn_ToBase64")
+            Assert.Equal("QQ==", form.Controls("tBox_Encoded").Text)
+
+            CType(form.Controls("dd_Encoding"), ComboBox).SelectedItem = "UNICODE"
+            Press(form, "btn_ToBase64")
+            Assert.Equal("QQA=", form.Controls("tBox_Encoded").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FromBase64GivesTheTextBackAndEmptyForEmpty()
+        Using form As Form = ShowForm()
+            CType(form.Controls("dd_Encoding"), ComboBox).SelectedItem = "UNICODE"
+            form.Controls("tBox_Encoded").Text = "QQA="
+            Press(form, "btn_FromBase64")
+            Assert.Equal("A", form.Controls("tBox_Clear").Text)
+
+            form.Controls("tBox_Encoded").Text = ""
+            Press(form, "btn_FromBase64")
+            Assert.Equal("", form.Controls("tBox_Clear").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EachClearButtonEmptiesItsBox()
+        Using form As Form = ShowForm()
+            form.Controls("tBox_Clear").Text = "A"
+            form.Controls("tBox_Encoded").Text = "QQ=="
+            Press(form, "btn_ClearClear")
+            Assert.Equal("", form.Controls("tBox_Clear").Text)
+            Assert.Equal("QQ==", form.Controls("tBox_Encoded").Text)
+            Press(form, "btn_ClearEncoded")
+            Assert.Equal("", form.Controls("tBox_Encoded").Text)
+        End Using
+    End Sub
+End Class
