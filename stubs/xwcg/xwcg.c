@@ -32,8 +32,7 @@ int xwcgCreateBuffer(const char *inTemplateFile, const char *inParamsStr, unsign
 	if (used == 0) { free(text); return -1; }
 
 	size_t paramsLength = strlen(inParamsStr);
-	char *params = malloc(paramsLength + 1);
-	memcpy(params, inParamsStr, paramsLength + 1);
+	char *params = strdup(inParamsStr);
 	/* each param is used once: taken from this list when it replaces a template line */
 	size_t count = 1;
 	for (char *p = params; *p; p++) if (*p == '|') { *p = '\0'; count++; }
