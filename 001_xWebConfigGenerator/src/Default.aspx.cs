@@ -187,7 +187,7 @@ namespace xWebConfigGenerator
 		{
 			string SourceLine, cpLine;
 			
-			if (Strings.StrComp(_AllowUserFromURL, "1", CompareMethod.Binary) != 0) {
+			if (!FoundValidUser & Strings.StrComp(_AllowUserFromURL, "1", CompareMethod.Binary) != 0) {
 				AuthUsername = "";
 				DisplayName = "";
 				Password = "";
@@ -198,7 +198,7 @@ namespace xWebConfigGenerator
 				cpLine = paramLine;
 				if (Strings.StrComp(SourceLine, "", CompareMethod.Binary) > 0) SourceLine += "|";
 				if (cpLine.IndexOf(pEnabled) > - 1) {
-					SourceLine += cpLine.Substring(0, pEnabled.Length) + "1";
+					SourceLine += cpLine.Substring(0, pEnabled.Length) + (FoundValidUser ? "1" : "0");
 				} else if (cpLine.IndexOf(pUsername) > - 1) {
 					SourceLine += cpLine.Substring(0, pUsername.Length) + Username;
 				} else if (cpLine.IndexOf(pAuthUsername) > - 1) {

@@ -19,6 +19,7 @@ namespace xWebConfigGenerator.Tests
 			return response.Content.ReadAsStringAsync().Result.Replace("\r", "");
 		}
 
+		// Web.config sets ALLOW_USER_FROM_URL=0, which must not blank a matched account's own values.
 		[Fact]
 		public void KnownAccountDownloadsTheFilledTemplate()
 		{

@@ -33,7 +33,11 @@ Public Class Base64
     'Calls: FromBase64 function.
     'Sets the tBox_Clear to the result of FromBase64(input As string, encoding As string) 
     Private Sub btn_FromBase64_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_FromBase64.Click
-        tBox_Clear.Text = FromBase64(tBox_Encoded.Text, dd_Encoding.SelectedItem)
+        Try
+            tBox_Clear.Text = FromBase64(tBox_Encoded.Text, dd_Encoding.SelectedItem)
+        Catch ex As FormatException
+            System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text)
+        End Try
 
     End Sub
 
@@ -73,7 +77,7 @@ Public Class Base64
         Dim BA() As Byte
 
         If str > "" Then
-            ' Throws FormatException when the text is not valid Base64; it is not caught here.
+            ' Throws FormatException when the text is not valid Base64; the click handler shows its message.
             BA = Convert.FromBase64String(str)
             ' to string
             Select Case Encoding

@@ -40,6 +40,27 @@ Public Class Base64Tests
     End Sub
 
     <Fact>
+    Public Sub FromBase64ShowsAMessageForTextThatIsNotBase64()
+        Using form As Form = ShowForm()
+            form.Controls("tBox_Clear").Text = "A"
+            form.Controls("tBox_Encoded").Text = "not Base64!"
+            ' Closes the message box that the click opens; the click returns once it is closed.
+            Dim shown As Boolean = False
+            Dim closer As New Timer With {.Interval = 200}
+            AddHandler closer.Tick, Sub()
+                                        For Each open As Form In Application.OpenForms
+                                            If open IsNot form Then shown = True : open.Close() : Exit For
+                                        Next
+                                    End Sub
+            closer.Start()
+            Press(form, "btn_FromBase64")
+            closer.Stop()
+            Assert.True(shown)
+            Assert.Equal("A", form.Controls("tBox_Clear").Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EachClearButtonEmptiesItsBox()
         Using form As Form = ShowForm()
             form.Controls("tBox_Clear").Text = "A"
