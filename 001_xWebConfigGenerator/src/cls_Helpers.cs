@@ -86,7 +86,7 @@ namespace xWebConfigGenerator
 			return _Return;
 		}
 
-		public string wxcg_EncryptString(string PlainStr, string SaltStr)
+		public string xwcg_EncryptString(string PlainStr, string SaltStr)
 		{
 			string inPlainStr = PlainStr + "\0";
 			string outEncryptedStr;

@@ -51,7 +51,7 @@ namespace xWebConfigGenerator.Tests
 		{
 			cls_Helpers helpers = new cls_Helpers();
 			string salt = ConfigurationManager.AppSettings["SALT_DECRYPT_KEY"];
-			string encrypted = helpers.wxcg_EncryptString("alice", salt);
+			string encrypted = helpers.xwcg_EncryptString("alice", salt);
 			Assert.NotEqual("alice", encrypted);
 			Assert.Equal(Uri.EscapeDataString(encrypted), encrypted);
 			Assert.Equal("alice", helpers.xwcg_DecryptString(encrypted, salt));
