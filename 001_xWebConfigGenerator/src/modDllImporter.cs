@@ -11,13 +11,13 @@ namespace xWebConfigGenerator
 		private const string _xwcgEncryptStringFuncName = "xwcgEncryptString";
 		private const string _xwcgDecryptStringFuncName = "xwcgDecryptString";
 
-		[DllImport("C:\\xwcg\\xwcg.dll", EntryPoint = "xwcgCreateBuffer", SetLastError = true, CallingConvention = CallingConvention.StdCall)]
+		[DllImport(_xwcgDllFilename, EntryPoint = _xwcgCreateBufferFuncName, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
 		public static extern int xwcgCreateBuffer(string inTemplateFile, string inParamsStr, uint inBufSize, IntPtr outBuf);
 
-		[DllImport("C:\\xwcg\\xwcg.dll", EntryPoint = "xwcgEncryptString", SetLastError = true, CallingConvention = CallingConvention.StdCall)]
+		[DllImport(_xwcgDllFilename, EntryPoint = _xwcgEncryptStringFuncName, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
 		public static extern bool xwcgEncryptString(string inPlainStr, string inSaltStr, ref string outEncryptedStr);
 
-		[DllImport("C:\\xwcg\\xwcg.dll", EntryPoint = "xwcgDecryptString", SetLastError = true, CallingConvention = CallingConvention.StdCall)]
+		[DllImport(_xwcgDllFilename, EntryPoint = _xwcgDecryptStringFuncName, SetLastError = true, CallingConvention = CallingConvention.StdCall)]
 		public static extern bool xwcgDecryptString(string inEncryptedStr, string inSaltStr, ref string outDecryptedStr);
 	}
 
