@@ -113,7 +113,6 @@ namespace xWebConfigGenerator
 			bool FoundValidUser;
 			string reqEnabled, reqconfUSER, reqconfAUTH, reqconfDISPLAY, reqconfPWD;
 			ArrayList aryParam = new ArrayList();
-			string AllParams;
 
 			System.Xml.XmlTextReader xw;
 
@@ -178,9 +177,7 @@ namespace xWebConfigGenerator
 				reqconfPWD = reqPWD;
 			}
 
-			AllParams = ReplaceAccountValues(aryParam, FoundValidUser, reqconfUSER, reqconfAUTH, reqconfDISPLAY, reqconfPWD);
-
-			return AllParams;
+			return ReplaceAccountValues(aryParam, FoundValidUser, reqconfUSER, reqconfAUTH, reqconfDISPLAY, reqconfPWD);
 		}
 
 		private string ReplaceAccountValues(ArrayList @params, bool FoundValidUser, string Username, string AuthUsername, string DisplayName, string Password)

@@ -36,9 +36,9 @@ namespace xWebConfigGenerator
 			InvalidKey = false;
 
 			byte[] outBytes=null;
-			byte[] _Return=null, returnBuffer=null;
+			byte[] _Return=null;
 			do {
-				IntPtr outBuf = Marshal.AllocHGlobal(Convert.ToInt32(BufferSize));
+				IntPtr outBuf = Marshal.AllocHGlobal(BufferSize);
 				pinHandle = GCHandle.Alloc(outBuf);
 
 				knum = modDllImporter.xwcgCreateBuffer(inTemplateFile, inParamsStr, System.Convert.ToUInt32(BufferSize), outBuf);
@@ -52,7 +52,7 @@ namespace xWebConfigGenerator
 						break;
 					default:
 						if (knum > 0) {
-							outBytes = new byte[(knum - 1) + 1];
+							outBytes = new byte[knum];
 							Marshal.Copy(outBuf, outBytes, 0, knum);
 						}
 						break;
@@ -64,7 +64,7 @@ namespace xWebConfigGenerator
 			if (!InvalidKey & knum > 0) {
 				_Return = outBytes;
 			} else if (InvalidKey) {
-				_Return = returnBuffer;
+				_Return = null;
 			}
 
 			return _Return;

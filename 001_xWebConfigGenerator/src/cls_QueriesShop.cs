@@ -107,7 +107,7 @@ namespace xWebConfigGenerator
 		{
 			MySqlDataAdapter dadapter;
 			DataTable dtable;
-			byte[] item = default(byte[]);
+			byte[] item = null;
 
 			string sqlQ = "SELECT NinjaConfigAPR FROM shop_ninja_config WHERE GUID=:KeyGUID;";
 			dadapter = new MySqlDataAdapter(sqlQ, Vars.ConnectionShop);
