@@ -6,7 +6,7 @@ using Xunit;
 
 namespace xWebConfigGenerator.Tests
 {
-	// Through the running host that the README's test command starts (001_xWebConfigGenerator/start.sh).
+	// Through the running host that the README's test command starts (xWebConfigGenerator/start.sh).
 	public class PageTests
 	{
 		private static readonly HttpClient client = new HttpClient { Timeout = TimeSpan.FromMinutes(3) };

@@ -4,7 +4,7 @@ using Xunit;
 
 namespace xWebConfigGenerator.Tests
 {
-	// Against the MariaDB that the README's test command starts, with 001_xWebConfigGenerator/schema.sql loaded.
+	// Against the MariaDB that the README's test command starts, with xWebConfigGenerator/schema.sql loaded.
 	public class ShopTests
 	{
 		[Fact]
